@@ -1149,6 +1149,7 @@ Public Class Form1
         Dim pos As Integer = pointer + smbiosdata(pointer + 1)
         For i = pos To smbiosdata.Length - 1
             If smbiosdata(i) = 0 And smbiosdata(i + 1) = 0 Then
+                PrintRaw(i + 1)
                 Exit For
             End If
         Next
