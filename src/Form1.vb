@@ -46,7 +46,7 @@ Public Class Form1
     ''' pn and d1 are never reset between passes. Until the first pass has parsed Types 0 and 2, pn
     ''' is Nothing and d1 is Date's minimum value.
     ''' </summary>
-    Dim d2 As Date = "04/01/2012"
+    Dim d2 As Date = #4/1/2012#
     Dim pn As String
 
 
@@ -175,6 +175,7 @@ Public Class Form1
 
         Catch err As ManagementException
             MessageBox.Show("An error occurred while querying for WMI data: " & err.Message)
+            If smbiosdata Is Nothing Then End
         End Try
 
     End Sub
@@ -208,9 +209,9 @@ Public Class Form1
                 sn = smbiosdata(p + 8)
                 If sn <> 0 Then
                     data &= "  Release Date" & tabz(4) & "String" & sn & " - " & Chr(34) & sarray(sn) & Chr(34) & vbCrLf
-                    ' The string is converted to Date using the current culture. A string that
-                    ' cannot be parsed throws InvalidCastException.
-                    d1 = sarray(sn)
+                    ' The string is read month first, as SMBIOS writes it, whatever the culture. A
+                    ' string that cannot be parsed throws FormatException.
+                    d1 = Date.Parse(sarray(sn), Globalization.CultureInfo.InvariantCulture)
                 End If
 
                 ' A structure with no strings ends in two nulls. This steps onto the second null
@@ -476,6 +477,7 @@ Public Class Form1
                 End If
 
 
+                GetSarray()
                 If smbiosdata(pointer) = 0 And smbiosdata(pointer + 1) = 0 Then
                     pointer = pointer + 1
                 End If
@@ -509,6 +511,7 @@ Public Class Form1
                     data &= "  " & tabz(5) & "String1 - " & Chr(34) & GetString() & Chr(34) & vbCrLf
                 End If
 
+                GetSarray()
                 If smbiosdata(pointer) = 0 And smbiosdata(pointer + 1) = 0 Then
                     pointer = pointer + 1
                 End If
@@ -525,6 +528,7 @@ Public Class Form1
                 End If
 
 
+                GetSarray()
                 If smbiosdata(pointer) = 0 And smbiosdata(pointer + 1) = 0 Then
                     pointer = pointer + 1
                 End If
@@ -636,36 +640,37 @@ Public Class Form1
 
                 GetRaw()
                 pointer = pointer + smbiosdata(pointer + 1)
-                If smbiosdata(p + 5) = 1 Then
+                If smbiosdata(p + 4) = 1 Then
                     data &= "  Location" & tabz(4) & "String1 - " & Chr(34) & GetString() & Chr(34) & vbCrLf
                 End If
 
                 ' Same ordering rule: each field is printed only if its string number equals its
                 ' position, so GetString returns the matching string.
-                If smbiosdata(p + 6) = 2 Then
+                If smbiosdata(p + 5) = 2 Then
                     data &= "  Manufactorer" & tabz(4) & "String2 - " & Chr(34) & GetString() & Chr(34) & vbCrLf
                 End If
 
-                If smbiosdata(p + 7) = 3 Then
+                If smbiosdata(p + 6) = 3 Then
                     data &= "  Manufacturer Date" & tabz(4) & "String3 - " & Chr(34) & GetString() & Chr(34) & vbCrLf
                 End If
 
-                If smbiosdata(p + 8) = 4 Then
+                If smbiosdata(p + 7) = 4 Then
                     data &= "  Serial Number" & tabz(4) & "String4 - " & Chr(34) & GetString() & Chr(34) & vbCrLf
                 End If
 
-                If smbiosdata(p + 9) = 5 Then
+                If smbiosdata(p + 8) = 5 Then
                     data &= "  Device Name" & tabz(4) & "String5 - " & Chr(34) & GetString() & Chr(34) & vbCrLf
                 End If
 
-                If smbiosdata(p + 10) = 6 Then
+                If smbiosdata(p + 14) = 6 Then
                     data &= "  SBDS Version" & tabz(4) & "String6 - " & Chr(34) & GetString() & Chr(34) & vbCrLf
                 End If
 
-                If smbiosdata(p + 11) = 7 Then
+                If smbiosdata(p + 20) = 7 Then
                     data &= "  SBDS Device Chemistry" & tabz(4) & "String7 - " & Chr(34) & GetString() & Chr(34) & vbCrLf
                 End If
 
+                GetSarray()
                 If smbiosdata(pointer) = 0 And smbiosdata(pointer + 1) = 0 Then
                     pointer = pointer + 1
                 End If
@@ -960,6 +965,7 @@ Public Class Form1
                 End If
 
 
+                GetSarray()
                 If smbiosdata(pointer) = 0 And smbiosdata(pointer + 1) = 0 Then
                     pointer = pointer + 1
                 End If
@@ -1096,7 +1102,8 @@ Public Class Form1
     End Function
     ''' <summary>
     ''' Reads the whole string set into sarray. The empty string that ends the loop is also added.
-    ''' With no strings the set is just the placeholder and one empty entry.
+    ''' With no strings the set is just the placeholder and one empty entry. After GetString calls it
+    ''' reads only the strings left, so pointer ends on the null that ends the set.
     ''' </summary>
     Private Sub GetSarray()
         Dim x As String = ""
