@@ -160,15 +160,15 @@ Public Class Form1
 
         Try
             searcher = New ManagementObjectSearcher("root\WMI", "SELECT * FROM MSSmBios_RawSMBiosTables")
-            Dim envVar As ManagementObject
+            Dim smbiosTable As ManagementObject
 
-            For Each envVar In searcher.Get()
+            For Each smbiosTable In searcher.Get()
                 ' A null SMBiosData ends the process at once.
-                If envVar.Item("SMBiosData") Is Nothing Then
+                If smbiosTable.Item("SMBiosData") Is Nothing Then
                     MsgBox("Error getting SMBios Data", MsgBoxStyle.Critical)
                     End
                 Else
-                    smbiosdata = envVar.Item("SMBiosData")
+                    smbiosdata = smbiosTable.Item("SMBiosData")
                     bsize = smbiosdata.Length
                 End If
             Next
