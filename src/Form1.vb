@@ -33,7 +33,7 @@ Public Class Form1
     Dim p As Integer
     Dim AtEnd As Boolean = False
     Dim k As Integer = 0
-    Dim fixit As Boolean = False
+    Dim skip As Boolean = False
     Dim Health As Boolean = True
     ''' <summary>
     ''' String set of the current structure. Index 0 is a placeholder so SMBIOS string numbers,
@@ -60,7 +60,7 @@ Public Class Form1
             ' With "skip", GetData ends the process right after the WMI read, before any parsing
             ' or window.
             If arg = "skip" Then
-                Form1.fixit = True
+                Form1.skip = True
             End If
         Next
         Form1.GetData()
@@ -83,7 +83,7 @@ Public Class Form1
         GetSMBios()
 
 
-        If fixit = True Then
+        If skip = True Then
             End
         End If
 
