@@ -1064,7 +1064,7 @@ Public Class Form1
     ''' <summary>
     ''' Pads to two hex digits. Example: 10 gives "0A" and 171 gives "AB".
     ''' </summary>
-    Private Function FormUUID(ByVal value) As Object
+    Private Function FormUUID(ByVal value) As String
 
         Dim x As String = ""
         x = Hex(value)
@@ -1166,13 +1166,13 @@ Public Class Form1
         Dim rt As String = ""
         Dim x As Integer = 0
         For i = pointer To k1
-            If Int(smbiosdata(i)) < 16 Then
-                output &= "0" & Hex(Int(smbiosdata(i))) & " "
+            If smbiosdata(i) < 16 Then
+                output &= "0" & Hex(smbiosdata(i)) & " "
             Else
-                output &= Hex(Int(smbiosdata(i))) & " "
+                output &= Hex(smbiosdata(i)) & " "
             End If
 
-            If Int(smbiosdata(i)) < 32 Or Int(smbiosdata(i)) > 127 Then
+            If smbiosdata(i) < 32 Or smbiosdata(i) > 127 Then
                 rt &= "."
             Else
                 rt &= Chr(smbiosdata(i))
