@@ -704,10 +704,8 @@ Public Class Form1
                 GetRaw()
                 pointer = pointer + smbiosdata(pointer + 1)
 
-                Dim Description As String
                 If smbiosdata(p + 4) = 1 Then
-                    Description = GetString()
-                    data &= "  Description" & tabz(4) & "String1 - " & Chr(34) & Description & Chr(34) & vbCrLf
+                    data &= "  Description" & tabz(4) & "String1 - " & Chr(34) & GetString() & Chr(34) & vbCrLf
 
                 End If
 
@@ -752,8 +750,7 @@ Public Class Form1
 
                 data &= tabz(5) & "Location = " & loc & vbCrLf
                 If smbiosdata(p + 14) = 1 Then
-                    Dim Description As String = GetString()
-                    data &= "  Description" & tabz(4) & "String1 - " & Chr(34) & Description & Chr(34) & vbCrLf
+                    data &= "  Description" & tabz(4) & "String1 - " & Chr(34) & GetString() & Chr(34) & vbCrLf
                 End If
 
                 If smbiosdata(pointer) = 0 And smbiosdata(pointer + 1) = 0 Then
